@@ -24,10 +24,8 @@ Public Class CamTests
         Return RowsOf(f.PictureBox1.Image, 150, Color.Blue, 114, 494)
     End Function
 
-    ''' <summary>Shows the form on the shipped data file and clicks Run.</summary>
-    Private Shared Function StartOnShippedData(ByRef top As String) As RPcamdesignBELBEVIO.RPcamdesignBELBEVIO
-        top = NewDataDir()
-        CopyShipped(Part, "PCAMDESIGNORF.DAT", top)
+    ''' <summary>Shows the form as the program starts it and clicks Run.</summary>
+    Private Shared Function Started() As RPcamdesignBELBEVIO.RPcamdesignBELBEVIO
         Dim f As New RPcamdesignBELBEVIO.RPcamdesignBELBEVIO()
         f.Show()
         f.Run.PerformClick()
@@ -47,9 +45,7 @@ Public Class CamTests
     Public Sub RunPlotsTheFollowerAngleOfTheFile()
         OnUi(Sub()
                  WriteCam(NewDataDir(), 135, 35)
-                 Using f As New RPcamdesignBELBEVIO.RPcamdesignBELBEVIO()
-                     f.Show()
-                     f.Run.PerformClick()
+                 Using f = Started()
                      Assert.Equal(1, Module1.P_page)
                      Assert.True(Module1.graphIsCreated)
                      Assert.Equal({350, 351}, PageRows(f))
@@ -61,9 +57,7 @@ Public Class CamTests
     Public Sub NextPGoesThroughPagesTwoToEightAndStaysOnEight()
         OnUi(Sub()
                  WriteCam(NewDataDir(), 135, 35)
-                 Using f As New RPcamdesignBELBEVIO.RPcamdesignBELBEVIO()
-                     f.Show()
-                     f.Run.PerformClick()
+                 Using f = Started()
                      For Each expected In {2, 3, 4, 5, 6, 7, 8, 8}
                          Dim before = f.PictureBox1.Image
                          f.NextP.PerformClick()
@@ -82,9 +76,7 @@ Public Class CamTests
         OnUi(Sub()
                  Dim top = NewDataDir()
                  WriteCam(top, 135, 35)
-                 Using f As New RPcamdesignBELBEVIO.RPcamdesignBELBEVIO()
-                     f.Show()
-                     f.Run.PerformClick()
+                 Using f = Started()
                      f.NextP.PerformClick()
                      f.PrevP.PerformClick()
                      Assert.Equal(1, Module1.P_page)
@@ -100,8 +92,9 @@ Public Class CamTests
     <Fact>
     Public Sub SaveGWritesTheShownPageAsBmpAndCancelWritesNothing()
         OnUi(Sub()
-                 Dim top As String = Nothing
-                 Using f = StartOnShippedData(top)
+                 Dim top = NewDataDir()
+                 CopyShipped(Part, "PCAMDESIGNORF.DAT", top)
+                 Using f = Started()
                      CheckSaveG(f, f.SaveG, f.SaveFileDialog1, f.PictureBox1, top, 114, 494)
                  End Using
              End Sub)
@@ -110,8 +103,9 @@ Public Class CamTests
     <Fact>
     Public Sub PrintGSendsThePageToThePrinterAndCancelPrintsNothing()
         OnUi(Sub()
-                 Dim top As String = Nothing
-                 Using f = StartOnShippedData(top)
+                 Dim top = NewDataDir()
+                 CopyShipped(Part, "PCAMDESIGNORF.DAT", top)
+                 Using f = Started()
                      CheckPrintG(f, f.PrintG)
                  End Using
              End Sub)

@@ -29,11 +29,8 @@ Public Class PikTests
         Return RowsOf(f.PictureBox1.Image, 150, Color.Blue, 133, 361)
     End Function
 
-    ''' <summary>Shows the form on the shipped data files and clicks Run.</summary>
-    Private Shared Function StartOnShippedData(ByRef top As String) As RPikpolleg.RPikpolleg
-        top = NewDataDir()
-        CopyShipped(Part, "PIKPOLLEG.DAT", top)
-        CopyShipped(Part, "PIKPOLLEG.TRJ", top)
+    ''' <summary>Shows the form as the program starts it and clicks Run.</summary>
+    Private Shared Function Started() As RPikpolleg.RPikpolleg
         Dim f As New RPikpolleg.RPikpolleg()
         f.Show()
         f.Run.PerformClick()
@@ -53,9 +50,7 @@ Public Class PikTests
     Public Sub RunPlotsTheFootMotionOfTheFiles()
         OnUi(Sub()
                  WritePik(NewDataDir(), 0.25, 0)
-                 Using f As New RPikpolleg.RPikpolleg()
-                     f.Show()
-                     f.Run.PerformClick()
+                 Using f = Started()
                      Assert.Equal(1, Module1.P_page)
                      Assert.True(Module1.graphIsCreated)
                      Assert.Equal({217, 218}, TopPanelRows(f))
@@ -67,9 +62,7 @@ Public Class PikTests
     Public Sub NextPGoesThroughPagesTwoToFourAndStaysOnFour()
         OnUi(Sub()
                  WritePik(NewDataDir(), 0, 45)
-                 Using f As New RPikpolleg.RPikpolleg()
-                     f.Show()
-                     f.Run.PerformClick()
+                 Using f = Started()
                      f.NextP.PerformClick()
                      Assert.Equal(2, Module1.P_page)
                      Assert.Equal({217, 218}, TopPanelRows(f))
@@ -89,9 +82,7 @@ Public Class PikTests
         OnUi(Sub()
                  Dim top = NewDataDir()
                  WritePik(top, 0.25, 0)
-                 Using f As New RPikpolleg.RPikpolleg()
-                     f.Show()
-                     f.Run.PerformClick()
+                 Using f = Started()
                      f.NextP.PerformClick()
                      f.PrevP.PerformClick()
                      Assert.Equal(1, Module1.P_page)
@@ -107,8 +98,10 @@ Public Class PikTests
     <Fact>
     Public Sub SaveGWritesTheShownPageAsBmpAndCancelWritesNothing()
         OnUi(Sub()
-                 Dim top As String = Nothing
-                 Using f = StartOnShippedData(top)
+                 Dim top = NewDataDir()
+                 CopyShipped(Part, "PIKPOLLEG.DAT", top)
+                 CopyShipped(Part, "PIKPOLLEG.TRJ", top)
+                 Using f = Started()
                      CheckSaveG(f, f.SaveG, f.SaveFileDialog1, f.PictureBox1, top, 133, 361)
                  End Using
              End Sub)
@@ -117,8 +110,10 @@ Public Class PikTests
     <Fact>
     Public Sub PrintGSendsThePageToThePrinterAndCancelPrintsNothing()
         OnUi(Sub()
-                 Dim top As String = Nothing
-                 Using f = StartOnShippedData(top)
+                 Dim top = NewDataDir()
+                 CopyShipped(Part, "PIKPOLLEG.DAT", top)
+                 CopyShipped(Part, "PIKPOLLEG.TRJ", top)
+                 Using f = Started()
                      CheckPrintG(f, f.PrintG)
                  End Using
              End Sub)
@@ -132,9 +127,7 @@ Public Class PikTests
     Public Sub ButtonsClickedDuringTheAnimationDoNothing()
         OnUi(Sub()
                  WritePik(NewDataDir(), 0.25, 0)
-                 Using f As New RPikpolleg.RPikpolleg()
-                     f.Show()
-                     f.Run.PerformClick()
+                 Using f = Started()
                      f.NextP.PerformClick()
                      f.NextP.PerformClick()
                      Dim clicks = 0
