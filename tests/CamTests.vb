@@ -89,6 +89,25 @@ Public Class CamTests
              End Sub)
     End Sub
 
+    ''' <summary>
+    ''' While the three-turn animation of page 6 runs, its DoEvents lets clicks through; Run,
+    ''' NextP, PrevP and SaveG must let the drawing finish undisturbed.
+    ''' </summary>
+    <Fact>
+    Public Sub ButtonsClickedDuringTheAnimationDoNothing()
+        OnUi(Sub()
+                 WriteCam(NewDataDir(), 135, 35)
+                 Using f = Started()
+                     For page = 2 To 5
+                         f.NextP.PerformClick()
+                     Next
+                     ClickDuring(f, f.NextP, f.Run, f.NextP, f.PrevP, f.SaveG)
+                     Assert.Equal(6, Module1.P_page)
+                     Assert.True(Module1.graphIsCreated)
+                 End Using
+             End Sub)
+    End Sub
+
     <Fact>
     Public Sub SaveGWritesTheShownPageAsBmpAndCancelWritesNothing()
         OnUi(Sub()

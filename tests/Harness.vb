@@ -76,6 +76,36 @@ Friend Module Harness
         Return timer
     End Function
 
+    ''' <summary>
+    ''' Clicks draw, and while that page is drawn clicks each of buttons every 100 ms, cancelling
+    ''' any dialog: the buttons must have been clicked and no dialog may have opened. The clicker
+    ''' pauses while its own clicks run, so a click that does act cannot nest the next ones.
+    ''' </summary>
+    Public Sub ClickDuring(f As Form, draw As Button, ParamArray buttons As Button())
+        Dim clicks = 0
+        Dim seen As New List(Of String)
+        Dim answerer = DialogAnswerer(f, False, seen)
+        Dim clicker As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler clicker.Tick,
+            Sub()
+                clicker.Stop()
+                clicks += 1
+                For Each button In buttons
+                    button.PerformClick()
+                Next
+                clicker.Start()
+            End Sub
+        clicker.Start()
+        Try
+            draw.PerformClick()
+        Finally
+            clicker.Stop()
+            answerer.Stop()
+        End Try
+        Assert.True(clicks > 0)
+        Assert.Empty(seen)
+    End Sub
+
     ''' <summary>The rows of column x of the page whose pixel has the given colour, between top and bottom.</summary>
     Public Function RowsOf(page As Image, x As Integer, colour As Color, top As Integer, bottom As Integer) As List(Of Integer)
         Dim bmp = DirectCast(page, Bitmap)

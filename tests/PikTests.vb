@@ -120,8 +120,8 @@ Public Class PikTests
     End Sub
 
     ''' <summary>
-    ''' While the animation of page 4 runs, its DoEvents lets clicks through; Run, NextP and SaveG
-    ''' must let the drawing finish undisturbed.
+    ''' While the animation of page 4 runs, its DoEvents lets clicks through; Run, NextP, PrevP
+    ''' and SaveG must let the drawing finish undisturbed.
     ''' </summary>
     <Fact>
     Public Sub ButtonsClickedDuringTheAnimationDoNothing()
@@ -130,23 +130,7 @@ Public Class PikTests
                  Using f = Started()
                      f.NextP.PerformClick()
                      f.NextP.PerformClick()
-                     Dim clicks = 0
-                     Dim seen As New List(Of String)
-                     Dim answerer = DialogAnswerer(f, False, seen)
-                     Dim clicker As New Windows.Forms.Timer With {.Interval = 100}
-                     AddHandler clicker.Tick,
-                         Sub()
-                             clicks += 1
-                             f.Run.PerformClick()
-                             f.NextP.PerformClick()
-                             f.SaveG.PerformClick()
-                         End Sub
-                     clicker.Start()
-                     f.NextP.PerformClick()
-                     clicker.Stop()
-                     answerer.Stop()
-                     Assert.True(clicks > 0)
-                     Assert.Empty(seen)
+                     ClickDuring(f, f.NextP, f.Run, f.NextP, f.PrevP, f.SaveG)
                      Assert.Equal(4, Module1.P_page)
                      Assert.True(Module1.graphIsCreated)
                  End Using

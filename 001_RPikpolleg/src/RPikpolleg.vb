@@ -1020,8 +1020,8 @@ Public Class RPikpolleg
 
         ' graphIsCreated is True only between pages: P_INITIALIZE clears it and P_RELEASE sets it.
         ' While Exe is still drawing, including the animation loop that calls DoEvents, Run,
-        ' NextP, SaveG and PrintG clicks are ignored instead of re-entering Exe on a disposed or
-        ' half-drawn graph.
+        ' NextP, PrevP, SaveG and PrintG clicks are ignored instead of re-entering Exe on a
+        ' disposed or half-drawn graph.
         If graphIsCreated Then
 
             P_INITIALIZE()
@@ -1050,11 +1050,15 @@ Public Class RPikpolleg
 
     Private Sub PrevP_Click(sender As Object, e As EventArgs) Handles PrevP.Click
 
-        P_INITIALIZE()
-        P_page = P_page - 1
-        ' Going back below page 1 stays on page 1, which reads both data files again.
-        If P_page <= 0 Then P_page = 1
-        Exe()
+        If graphIsCreated Then
+
+            P_INITIALIZE()
+            P_page = P_page - 1
+            ' Going back below page 1 stays on page 1, which reads both data files again.
+            If P_page <= 0 Then P_page = 1
+            Exe()
+
+        End If
 
     End Sub
 

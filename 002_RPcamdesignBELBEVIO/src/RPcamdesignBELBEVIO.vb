@@ -523,8 +523,8 @@ Public Class RPcamdesignBELBEVIO
         ' A new bitmap is made for each page, so nothing from the previous page remains.
         PictureBox1.Image = New Bitmap(PictureBox1.ClientRectangle.Width, PictureBox1.ClientRectangle.Height)
         graph = Graphics.FromImage(PictureBox1.Image)
-        ' While a page is being drawn graphIsCreated is False. Run, NextP, SaveG and PrintG act
-        ' only when it is True.
+        ' While a page is being drawn graphIsCreated is False. Run, NextP, PrevP, SaveG and
+        ' PrintG act only when it is True.
         graphIsCreated = False
     End Sub
     Private Sub P_RELEASE()
@@ -551,10 +551,12 @@ Public Class RPcamdesignBELBEVIO
         End If
     End Sub
     Private Sub PrevP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrevP.Click
-        P_INITIALIZE()
-        ' On page 1, PrevP stays on page 1 and reads the data file again.
-        P_page -= 1 : If P_page <= 0 Then P_page = 1
-        Exe()
+        If graphIsCreated Then
+            P_INITIALIZE()
+            ' On page 1, PrevP stays on page 1 and reads the data file again.
+            P_page -= 1 : If P_page <= 0 Then P_page = 1
+            Exe()
+        End If
     End Sub
     Private Sub SaveG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveG.Click
         If graphIsCreated Then
