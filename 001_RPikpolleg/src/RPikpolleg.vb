@@ -54,6 +54,7 @@ Public Class RPikpolleg
     ''' </summary>
     Private Sub Exe()
 
+        Try
         Select Case P_page
             Case 1
 
@@ -939,7 +940,12 @@ Public Class RPikpolleg
                 NDPLOT = ND
         End Select
 
-        P_RELEASE()
+        Finally
+            ' A data file that ends early or holds a bad value makes Input throw. File 1 is closed
+            ' and the page released all the same, so the buttons and a new Run still work.
+            FileClose(1)
+            P_RELEASE()
+        End Try
 
     End Sub
 

@@ -16,6 +16,7 @@ Public Class RPcamdesignBELBEVIO
       
     Private Sub Exe()
         Dim W As Double, CW As Double, SW As Double
+        Try
         Select Case P_page
             Case 1
                 ' The file holds two blocks of 361 records, and the fields must come in exactly
@@ -478,7 +479,12 @@ Public Class RPcamdesignBELBEVIO
                 GAXES(graph) : NUMPEN = 1
                 SLINE(graph)
         End Select
-        P_RELEASE()
+        Finally
+            ' A data file that ends early or holds a bad value makes Input throw. File 1 is closed
+            ' and the page released all the same, so the buttons and a new Run still work.
+            FileClose(1)
+            P_RELEASE()
+        End Try
     End Sub
 
         ''' <summary>
