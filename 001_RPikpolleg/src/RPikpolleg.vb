@@ -1005,7 +1005,10 @@ Public Class RPikpolleg
     ''' </summary>
     Private Sub P_INITIALIZE()
 
+        Dim OLDIMAGE As Image = Me.PictureBox1.Image
         Me.PictureBox1.Image = New Bitmap(Me.PictureBox1.ClientRectangle.Width, Me.PictureBox1.ClientRectangle.Height)
+        ' The page before is disposed once the new one is shown, so the bitmaps do not pile up.
+        If OLDIMAGE IsNot Nothing Then OLDIMAGE.Dispose()
         graph = Graphics.FromImage(Me.PictureBox1.Image)
         graphIsCreated = False
 

@@ -526,8 +526,11 @@ Public Class RPcamdesignBELBEVIO
     End Sub
 
     Private Sub P_INITIALIZE()
-        ' A new bitmap is made for each page, so nothing from the previous page remains.
+        ' A new bitmap is made for each page, so nothing from the previous page remains. The
+        ' previous one is disposed once the new one is shown, so the bitmaps do not pile up.
+        Dim OLDIMAGE As Image = PictureBox1.Image
         PictureBox1.Image = New Bitmap(PictureBox1.ClientRectangle.Width, PictureBox1.ClientRectangle.Height)
+        If OLDIMAGE IsNot Nothing Then OLDIMAGE.Dispose()
         graph = Graphics.FromImage(PictureBox1.Image)
         ' While a page is being drawn graphIsCreated is False. Run, NextP, PrevP, SaveG and
         ' PrintG act only when it is True.
