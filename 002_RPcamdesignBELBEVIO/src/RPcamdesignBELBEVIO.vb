@@ -319,7 +319,7 @@ Public Class RPcamdesignBELBEVIO
                 PENTHICK = 1
                 For J = 1 To 361 Step 10
                     NDPLOT = 1
-                    W = J * DR
+                    W = (J - 1) * DR
                     ' Here the cam stays fixed and the follower (roller and pivot) is turned by −W
                     ' instead, showing the motion as seen from the cam.
                     CW = Math.Cos(-W)
