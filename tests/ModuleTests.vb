@@ -61,4 +61,20 @@ Public Class ModuleTests
         Assert.Equal("2.5", format(25000, 1, 10000))
     End Sub
 
+    <Fact>
+    Public Sub AxesOfRangesBelowAThousandthAreLabelledWithANegativePowerOfTen()
+        Using page As New Bitmap(800, 700), g = Graphics.FromImage(page)
+            PLOTS(g)
+            X0PLOT = 0 : XSPLOT = 0 : XFPLOT = 5 : XMINPLOT = 0 : XMAXPLOT = 0.0005 : NXPLOT = 5 : NVXPLOT = 1 : NDXPLOT = 1
+            Y0PLOT = 0 : YSPLOT = 0 : YFPLOT = 5 : YMINPLOT = 0 : YMAXPLOT = 0.0005 : NYPLOT = 5 : NVYPLOT = 1 : NDYPLOT = 1
+            Z0PLOT = 0 : ZSPLOT = 0 : ZFPLOT = 5 : ZMINPLOT = 0 : ZMAXPLOT = 0.0005 : NZPLOT = 5 : NVZPLOT = 1 : NDZPLOT = 1
+            XORG3D = 10 : YORG3D = 5
+            PSCALE3D()
+            GAXES3D(g)
+        End Using
+        ' Labels 0 to 5 with the factor x10^-4 beside each axis.
+        Assert.Equal(0.0001, P_DVV, 12)
+        Assert.Equal("-4", P_CNM)
+    End Sub
+
 End Class

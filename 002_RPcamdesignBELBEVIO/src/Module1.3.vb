@@ -109,9 +109,8 @@ Partial Module Module1
             ' Int rounds down, not toward zero, so a quotient of -2.3 gives -3 and magnitudes
             ' below one get a negative exponent.
             P_NDZ = Int(Math.Log(DLZ) / P_LD)
-            ' CInt throws OverflowException once 10 ^ P_NDZ is beyond the Integer range, that is
-            ' for an exponent of 10 or more.
-            P_DVV = CInt(10 ^ P_NDZ)
+            ' A negative exponent gives a fraction, such as 0.0001 for -4.
+            P_DVV = 10 ^ P_NDZ
         End If
         'COORDINATIONS OF OX SCALE
         DX = (XMAXPLOT - XMINPLOT) * NVXPLOT / NXPLOT
@@ -189,7 +188,7 @@ Partial Module Module1
         If DLX1 < 0.001 Or DLX1 >= 10000! Then
             P_NCA = 1
             P_NDZ = Int(Math.Log(DLX1) / P_LD)
-            P_DVV = CInt(10 ^ P_NDZ)
+            P_DVV = 10 ^ P_NDZ
         End If
         DY = (YMAXPLOT - YMINPLOT) * NVYPLOT / NYPLOT
         LNMY = 0
@@ -260,7 +259,7 @@ Partial Module Module1
         If DLx2 < 0.001 Or DLx2 >= 10000! Then
             P_NCA = 1
             P_NDZ = Int(Math.Log(DLx2) / P_LD)
-            P_DVV = CInt(10 ^ P_NDZ)
+            P_DVV = 10 ^ P_NDZ
         End If
         'coordinations and arithetic values of Oz axis scale
         '
