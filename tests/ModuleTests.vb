@@ -62,6 +62,22 @@ Public Class ModuleTests
     End Sub
 
     <Fact>
+    Public Sub LegendPutsBackTheSymbolAndPenItFound()
+        Using page As New Bitmap(800, 700), g = Graphics.FromImage(page)
+            PLOTS(g)
+            SYMBOL = "title" : PXSYMBOL = 1 : PYSYMBOL = 2
+            NUMPEN = 1 : PENTHICK = 3
+            PXLEGEND = 1 : PYLEGEND = 1 : PLEGENDWIDTH = 4 : PLEGENDHEIGHT = 1
+            NUMLEGEND = 1 : LEGENDSTRING(1) = "curve" : LMTYPE(1) = "SLINE" : NUMPLEGEND(1) = "2" : NUMTLEGEND(1) = "1"
+            PLEGEND(g)
+        End Using
+        Assert.Equal("title", SYMBOL)
+        Assert.Equal(3, PENTHICK)
+        Assert.Equal(Color.Blue.ToArgb(), P_PKIND.Color.ToArgb())
+        Assert.Equal(5.0F, P_PKIND.Width)
+    End Sub
+
+    <Fact>
     Public Sub AxesOfRangesBelowAThousandthAreLabelledWithANegativePowerOfTen()
         Using page As New Bitmap(800, 700), g = Graphics.FromImage(page)
             PLOTS(g)

@@ -148,9 +148,8 @@ Partial Module Module1
         Next I
         ' RESTORE LAST CONDITION
         SYMBOL = WSYMBOL : PXSYMBOL = WXSYMBOL : PYSYMBOL = WYSYMBOL
-        ' PENTHICK is not reset here. P_PSELECTION runs with the restored NUMPEN and the last
-        ' entry's thickness.
-        NUMPEN = WNUMPEN : P_PSELECTION()
+        ' NUMPEN and PENTHICK are put back before P_PSELECTION, so the pen is again the one found.
+        NUMPEN = WNUMPEN : PENTHICK = WPENTHICK : P_PSELECTION()
 
     End Sub
 
