@@ -247,6 +247,7 @@ Partial Module Module1
         ' position.
         PY = Int(P_H - P_YSTR - P_HS)
         graph.DrawString(D_SYMBOL, myFont, currentBrush, PX, PY)
+        myFont.Dispose() : currentBrush.Dispose()
     End Sub
     '
     Public Sub GSYMBOLVS(ByVal graph As Object)
@@ -265,6 +266,7 @@ Partial Module Module1
         ' is not rotated or shifted.
         graph.RotateTransform(90)
         graph.TranslateTransform(-PX, -PY - SF.Width / 2)
+        myFont.Dispose() : currentBrush.Dispose()
     End Sub
     '
     Public Sub DSYMBOL(ByVal graph As Object)
@@ -275,6 +277,7 @@ Partial Module Module1
         PX = Int(P_XSTR)
         PY = Int(P_H - P_YSTR - P_HS)
         graph.DrawString(D_SYMBOL, myFont, currentBrush, PX, PY)
+        myFont.Dispose() : currentBrush.Dispose()
     End Sub
 
 End Module

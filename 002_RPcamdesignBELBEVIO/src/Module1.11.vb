@@ -15,6 +15,7 @@ Partial Module Module1
         YSB = Int(P_H - P_YSTR - P_HS)
         graph.DrawString(D_SYMBOL, HAF, BRUSH, XSB, YSB)
 
+        HAF.Dispose() : BRUSH.Dispose()
     End Sub
     Public Sub PNUMCHK()
 
@@ -267,5 +268,6 @@ Partial Module Module1
             End If
         Next I
 
+        HAF1.Dispose() : HAF2.Dispose() : BRUSH.Dispose()
     End Sub
 End Module

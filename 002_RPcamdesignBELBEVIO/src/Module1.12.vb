@@ -317,6 +317,7 @@ Partial Module Module1
 
         Next i
 
+        S_font.Dispose() : S_font2.Dispose() : S_brush.Dispose()
     End Sub
 
 End Module

@@ -156,6 +156,7 @@ Partial Module Module1
                 Flag4 = False
             End If
         Next
+        font1.Dispose() : font2.Dispose() : brush.Dispose()
     End Sub
 
 

@@ -156,6 +156,7 @@ Partial Module Module1
             End If
 NXTCHR:
         Next COUNT
+        FNT.Dispose() : FNTS.Dispose() : BRS.Dispose()
     End Sub
 
     Sub PLOTDATE(ByVal graph)
@@ -166,6 +167,7 @@ NXTCHR:
         ' not scale with P_SCF.
         Dim RDT As String = NOW_Renamed.Year.ToString & "/" & NOW_Renamed.Month.ToString & "/" & NOW_Renamed.Day.ToString
         graph.DrawString(RDT, FNT, BRS, 38, 10)
+        FNT.Dispose() : BRS.Dispose()
     End Sub
 
     Sub PLOTTIME(ByVal graph)
@@ -176,6 +178,7 @@ NXTCHR:
         ' not scale with P_SCF.
         Dim RTM As String = NOW_Renamed.Hour.ToString & ":" & NOW_Renamed.Minute.ToString & ":" & NOW_Renamed.Second.ToString
         graph.DrawString(RTM, FNT, BRS, 127, 10)
+        FNT.Dispose() : BRS.Dispose()
     End Sub
 
     Public Sub PBOXSTR(ByVal graph)
@@ -208,5 +211,6 @@ NXTCHR:
         SYMBOL = SSYMBOL
         PXSYMBOL = SPXSYMBOL
         PYSYMBOL = SPYSYMBOL
+        PEN.Dispose()
     End Sub
 End Module

@@ -150,6 +150,7 @@ Partial Module Module1
         SYMBOL = WSYMBOL : PXSYMBOL = WXSYMBOL : PYSYMBOL = WYSYMBOL
         ' NUMPEN and PENTHICK are put back before P_PSELECTION, so the pen is again the one found.
         NUMPEN = WNUMPEN : PENTHICK = WPENTHICK : P_PSELECTION()
+        PEN1.Dispose()
 
     End Sub
 

@@ -261,6 +261,7 @@ l10:
         P_XSTR = XV
         P_YSTR = YC
         GSYMBOLV(graph)
+        pen.Dispose()
 
     End Sub
     Public Sub LNAXES(ByVal graph)

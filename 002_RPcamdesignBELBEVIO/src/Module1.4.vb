@@ -363,6 +363,7 @@ Partial Module Module1
         P_YSTR = YPO - NLET * 3
         Call GSYMBOLV(graph)
         ' END Z AXIS
+        BPEN.Dispose()
         Return
     End Sub
 End Module

@@ -33,6 +33,7 @@ Partial Module Module1
             XV = CInt(Int(P_XS + N * P_XD))
             graph.DrawLine(gpBlackPen, XV, YS, XV, YD)
         Next
+        gpBlackPen.Dispose()
     End Sub
     Public Sub GRIDY(ByVal graph)
         '***********************************************************************
@@ -47,6 +48,7 @@ Partial Module Module1
             YV = CInt(Int(P_H - P_YS - N * P_YD))
             graph.DrawLine(gpBlackPen, XS, YV, XD, YV)
         Next
+        gpBlackPen.Dispose()
     End Sub
     Public Sub GRIDLX(ByVal graph)
         '***********************************************************************
@@ -84,6 +86,7 @@ Partial Module Module1
         ' drawn here.
         X1 = CInt(Int(P_XS + P_XL))
         graph.DrawLine(gpBlackPen, X1, Y1, X1, Y2)
+        gpBlackPen.Dispose()
     End Sub
     Public Sub GRIDLY(ByVal graph)
         '***********************************************************************
@@ -116,6 +119,7 @@ Partial Module Module1
         ' This closes the top decade, which the loop stops short of.
         YV = CInt(Int(P_H - P_YS - P_YL))
         graph.DrawLine(gpBlackPen, X1, YV, X2, YV)
+        gpBlackPen.Dispose()
     End Sub
     Public Sub GRID3D(ByVal graph)
         '***********************************************************************
@@ -172,6 +176,7 @@ Partial Module Module1
                 graph.DrawLine(gpBlackPen, XS, YS, XD, YD)
             Next N
         Next M
+        gpBlackPen.Dispose()
     End Sub
 
     Public Sub SAAXES(ByVal graph)
@@ -212,6 +217,7 @@ Partial Module Module1
         graph.DrawLine(gpBlackPen, XV, YS, XD, YD)
         YD = CInt(Int(P_H - P_YS + 0.12 * P_SCF))
         graph.DrawLine(gpBlackPen, XV, YS, XD, YD)
+        gpBlackPen.Dispose()
     End Sub
 
 End Module

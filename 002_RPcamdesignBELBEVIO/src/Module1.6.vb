@@ -29,6 +29,7 @@ Partial Module Module1
         graph.DrawLine(PX, iX1, iW, iX2, iZ)
         iX1 = Int(P_XS - 0.12 * P_SCF)
         graph.DrawLine(PX, iX1, iW, iX2, iZ)
+        PX.Dispose()
     End Sub
 
     Public Sub AXISNX(ByVal graph)
@@ -267,6 +268,7 @@ J20:    D_SYMBOL = YANAME
         P_XSTR = ix1:
         P_YSTR = iy2
         GSYMBOLV(graph)
+        PX.Dispose()
     End Sub
 
     Public Sub LAXISNX(ByVal graph)

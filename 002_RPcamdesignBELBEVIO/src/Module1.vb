@@ -67,6 +67,9 @@ Partial Module Module1
 
     Public Sub PLOTS(graph)
         graph.Clear(Color.White)
+        ' The pen and brush of the page before are disposed, so they do not pile up.
+        If P_PKIND IsNot Nothing Then P_PKIND.Dispose()
+        If P_BCOLOR IsNot Nothing Then P_BCOLOR.Dispose()
         P_PKIND = New Pen(Color.Black, 1)
         P_BCOLOR = New SolidBrush(Color.Black)
         P_SCF = 38.0
@@ -89,6 +92,7 @@ Partial Module Module1
 
 
     Public Sub P_PSELECTION()
+        Dim OLDPEN As Object = P_PKIND
         ' Setting 1 maps to 2, 2 to 1, 3 to 5 and 4 to 3. Any other value keeps the previous
         ' P_THICK.
         If PENTHICK = 1 Then P_THICK = 2
@@ -105,9 +109,12 @@ Partial Module Module1
         If NUMPEN = 5 Then P_PKIND = New Pen(Color.Yellow, P_THICK)
         If NUMPEN = 6 Then P_PKIND = New Pen(Color.Cyan, P_THICK)
         If NUMPEN = 7 Then P_PKIND = New Pen(Color.Black, P_THICK)
+        ' The pen replaced is disposed, so pens do not pile up over a page.
+        If OLDPEN IsNot Nothing And OLDPEN IsNot P_PKIND Then OLDPEN.Dispose()
     End Sub
 
     Public Sub P_BSELECTION()
+        Dim OLDBRUSH As Object = P_BCOLOR
         If NUMPEN = 0 Then P_BCOLOR = New SolidBrush(Color.White)
         If NUMPEN = 1 Then P_BCOLOR = New SolidBrush(Color.Blue)
         If NUMPEN = 2 Then P_BCOLOR = New SolidBrush(Color.Red)
@@ -116,11 +123,13 @@ Partial Module Module1
         If NUMPEN = 5 Then P_BCOLOR = New SolidBrush(Color.Yellow)
         If NUMPEN = 6 Then P_BCOLOR = New SolidBrush(Color.Cyan)
         If NUMPEN = 7 Then P_BCOLOR = New SolidBrush(Color.Black)
+        If OLDBRUSH IsNot Nothing And OLDBRUSH IsNot P_BCOLOR Then OLDBRUSH.Dispose()
     End Sub
 
     Public Sub P_BPSELECTION()
         ' Uses the same colour numbering as P_BSELECTION, but keyed on NUMPOLYGON instead of
         ' NUMPEN.
+        Dim OLDBRUSH As Object = P_BCOLOR
         If NUMPOLYGON = 0 Then P_BCOLOR = New SolidBrush(Color.White)
         If NUMPOLYGON = 1 Then P_BCOLOR = New SolidBrush(Color.Blue)
         If NUMPOLYGON = 2 Then P_BCOLOR = New SolidBrush(Color.Red)
@@ -129,6 +138,7 @@ Partial Module Module1
         If NUMPOLYGON = 5 Then P_BCOLOR = New SolidBrush(Color.Yellow)
         If NUMPOLYGON = 6 Then P_BCOLOR = New SolidBrush(Color.Cyan)
         If NUMPOLYGON = 7 Then P_BCOLOR = New SolidBrush(Color.Black)
+        If OLDBRUSH IsNot Nothing And OLDBRUSH IsNot P_BCOLOR Then OLDBRUSH.Dispose()
     End Sub
 
     Public Sub PSCALE()
