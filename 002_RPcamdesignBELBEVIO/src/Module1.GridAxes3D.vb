@@ -85,7 +85,7 @@ Partial Module Module1
         Dim DLY As Double, Y As Double, Z As Double
         Dim DLZ As Double, DLZM As Double, DX As Double, XP As Double, YP As Double
         Dim DY As Double, DL As Double, DLX1 As Double, YMAXPLOTX As Double
-        Dim DZM As Double, DLx2 As Double, ZMAXPLOTX As Double, DSCALEZ As Double
+        Dim DZM As Double, DLX2 As Double, ZMAXPLOTX As Double, DSCALEZ As Double
         Dim P_NDZ As Integer, LNMX As Integer, LNMY As Integer, LNMZ As Integer
         Dim JND As Integer, ND As Integer
         'VISUALIZATION OF OX, OY AXES
@@ -243,22 +243,21 @@ Partial Module Module1
         '=================================================================
         'DEFENITION OF LARGESTST ABSOLUTE VALUE OF OZ
         DZM = Math.Abs(ZMINPLOT)
-        ' DlX is the same variable as DLX, because Visual Basic names ignore case. Its X-axis
-        ' value is no longer needed.
-        DlX = Math.Abs(ZMAXPLOT)
-        DLx2 = DlX
+        ' DLX is reused here; its X-axis value is no longer needed.
+        DLX = Math.Abs(ZMAXPLOT)
+        DLX2 = DLX
         ZMAXPLOTX = ZMAXPLOT
-        If DZM > DLx2 Then
-            DLx2 = DZM
+        If DZM > DLX2 Then
+            DLX2 = DZM
             ZMAXPLOTX = ZMINPLOT
         End If
         'scale visualization
         '
         P_NCA = 0
         P_NDC = NDZPLOT
-        If DLx2 < 0.001 Or DLx2 >= 10000! Then
+        If DLX2 < 0.001 Or DLX2 >= 10000! Then
             P_NCA = 1
-            P_NDZ = Int(Math.Log(DLx2) / P_LD)
+            P_NDZ = Int(Math.Log(DLX2) / P_LD)
             P_DVV = 10 ^ P_NDZ
         End If
         'coordinations and arithetic values of Oz axis scale

@@ -368,10 +368,8 @@ Public Class RPcamdesignBELBEVIO
                         CPLOT(graph)
                         NDPLOT = 361
                         For I = 1 To NDPLOT
-                            ' VB is not case-sensitive, so these are the same XPLOT, CW and XC
-                            ' names used elsewhere.
-                            xplot(i) = cw * xc(i) - sw * yc(i)
-                            yplot(i) = sw * xc(i) + cw * yc(i)
+                            XPLOT(I) = CW * XC(I) - SW * YC(I)
+                            YPLOT(I) = SW * XC(I) + CW * YC(I)
                         Next I
                         SLINE(graph)
 
