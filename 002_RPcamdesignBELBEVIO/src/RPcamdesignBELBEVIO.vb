@@ -13,7 +13,7 @@ Public Class RPcamdesignBELBEVIO
     Private THD(370) As Double, PSIC(370) As Double, PHI(370) As Double
     Private XB(370) As Double, YB(370) As Double
     Private NDPLOTB As Integer
-      
+
     Private Sub Exe()
         Dim W As Double, CW As Double, SW As Double
         Try
@@ -485,20 +485,20 @@ Public Class RPcamdesignBELBEVIO
         End Try
     End Sub
 
-        ''' <summary>
-        ''' Draws the header shared by every page: date, time, the name read from the file and a
-        ''' fixed title.
-        ''' </summary>
-        Private Sub Phead()
+    ''' <summary>
+    ''' Draws the header shared by every page: date, time, the name read from the file and a
+    ''' fixed title.
+    ''' </summary>
+    Private Sub Phead()
         PLOTDATE(graph)
-            PLOTTIME(graph)
-            PXSYMBOL = 10 : PYSYMBOL = 17.5
-            SYMBOL = STUDENT_NAME
-            PSYMBOL(graph)
-            PXSYMBOL = 1 : PYSYMBOL = 17.0
-            SYMBOL = "ローラ端揺動従節板カムの輪郭計算　by　PCAMDESIGNORF.BAS"
-            PSYMBOL(graph)
-        End Sub
+        PLOTTIME(graph)
+        PXSYMBOL = 10 : PYSYMBOL = 17.5
+        SYMBOL = STUDENT_NAME
+        PSYMBOL(graph)
+        PXSYMBOL = 1 : PYSYMBOL = 17.0
+        SYMBOL = "ローラ端揺動従節板カムの輪郭計算　by　PCAMDESIGNORF.BAS"
+        PSYMBOL(graph)
+    End Sub
 
     ''' <summary>
     ''' Draws a circle of roller radius RF around each point in XPLOT/YPLOT, converted to pixels.
