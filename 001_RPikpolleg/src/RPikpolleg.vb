@@ -1049,7 +1049,7 @@ Public Class RPikpolleg
 
             P_INITIALIZE()
             ' Going past page 4 stays on page 4, so NextP on the last page replays the animation.
-            P_page += +1
+            P_page += 1
             If P_page > Pagemax Then P_page = Pagemax
             Exe()
 
@@ -1134,7 +1134,7 @@ Public Class RPikpolleg
         e.Graphics.DrawImage(PictureBox1.Image, 0, 0)
     End Sub
 
-    Private Sub RPfk2r_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub RPikpolleg_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
     End Sub
 

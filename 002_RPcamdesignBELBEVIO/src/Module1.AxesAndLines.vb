@@ -57,17 +57,17 @@ Partial Module Module1
         Dim P_A As Double
         Dim DV As Double
         Dim Y As Double, YX As Double, XX As Double
-        Dim ILX As Integer, Constant As Integer
+        Dim ILX As Integer, I As Integer
         P_A = P_YS - 15
         ' This is the data step between labels, which fall on every NVXPLOT-th tick. For example,
         ' a range of 0 to 360 with NXPLOT = 12 and NVXPLOT = 3 gives DV = 90.
         DV = (XMAXPLOT - XMINPLOT) * NVXPLOT / NXPLOT
-        For Constant = 0 To P_NXVL
-            P_NUMBER = XMINPLOT + Constant * DV:
+        For I = 0 To P_NXVL
+            P_NUMBER = XMINPLOT + I * DV:
             ' PNUMCHK fills P_CNM and P_LNM, which are read just after, so it must run before they
             ' are used.
             PNUMCHK()
-            XX = P_XS + Constant * NVXPLOT * P_XD
+            XX = P_XS + I * NVXPLOT * P_XD
             YX = XX - 4.5 * P_LNM
             P_XSTR = YX:
             P_YSTR = P_A:
@@ -105,7 +105,7 @@ J20:    D_SYMBOL = XANAME
     End Sub
 
     Public Sub AXISNY(ByVal graph)
-        Dim LX As Double, LN As Double, LM As Integer, Constant As Integer
+        Dim LX As Double, LN As Double, LM As Integer, I As Integer
         Dim A, B As Double, DV As Double
         Dim DUM As String, ch As String
         Dim P_A As Double, XA As Double, YX As Double, XX As Double
@@ -129,14 +129,14 @@ J20:    D_SYMBOL = XANAME
         LTX = 0
 
         YX = P_XS - 10 'left vertical axis position for vertical axis labels
-        For Constant = 0 To P_NYVL
-            P_NUMBER = YMINPLOT + Constant * DV:
+        For I = 0 To P_NYVL
+            P_NUMBER = YMINPLOT + I * DV:
             PNUMCHK()
             ' LTX keeps the longest label so that the title at the end clears every number.
             If P_LNM > LTX Then LTX = P_LNM
             ' Labels are right-aligned to YX at about 7.5 units per character.
             XX = YX - 7.5 * P_LNM 'position for vertical axis labels
-            P_A = P_YS + Constant * NVYPLOT * P_YD - 3
+            P_A = P_YS + I * NVYPLOT * P_YD - 3
             P_XSTR = XX:
             P_YSTR = P_A:
             D_SYMBOL = P_CNM
@@ -169,7 +169,7 @@ J20:    D_SYMBOL = YANAME
 
     Public Sub AYAXIS(ByVal graph) 'Y-AXIS CASE inner grid
         Dim PX As New Pen(Color.Black, 1.0F)
-        Dim Constant As Integer, ILX As Integer, LTX As Integer, LM As Integer, ix1 As Integer, ix2 As Integer, iy1 As Integer, iy2 As Integer
+        Dim I As Integer, ILX As Integer, LTX As Integer, LM As Integer, ix1 As Integer, ix2 As Integer, iy1 As Integer, iy2 As Integer
         Dim A, B, DV, AA, BB, LN As Double
         Dim DUM As String, ch As String
         Dim P_A As Double, XA As Double, YX As Double, XX As Double, YFL As Double
@@ -189,8 +189,8 @@ J20:    D_SYMBOL = YANAME
             AA = P_A - 5.0
             BB = P_A 'position for Yaxis y=0
         End If
-        For Constant = 0 To NYPLOT
-            YX = P_YS + P_YD * Constant
+        For I = 0 To NYPLOT
+            YX = P_YS + P_YD * I
             ix1 = Int(BB)
             ix2 = Int(AA)
             iy1 = Int(P_H - YX)
@@ -219,8 +219,8 @@ J20:    D_SYMBOL = YANAME
         Else
             ix2 = Int(P_A + 7.0)
         End If
-        For Constant = 0 To P_NYVL
-            P_NUMBER = YMINPLOT + Constant * DV:
+        For I = 0 To P_NYVL
+            P_NUMBER = YMINPLOT + I * DV:
             PNUMCHK()
             If P_LNM > LTX Then LTX = P_LNM
             If X0APLOT < 0 Then
@@ -230,7 +230,7 @@ J20:    D_SYMBOL = YANAME
             End If
             ' CInt rounds to nearest while Int floors, so nearby positions here can differ by one
             ' pixel from those in AXISNY.
-            iy2 = CInt(P_YS + Constant * NVYPLOT * P_YD - 3.0 + 2.0)
+            iy2 = CInt(P_YS + I * NVYPLOT * P_YD - 3.0 + 2.0)
             P_XSTR = ix1:
             P_YSTR = iy2:
             D_SYMBOL = P_CNM

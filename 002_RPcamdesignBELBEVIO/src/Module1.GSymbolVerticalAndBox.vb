@@ -8,7 +8,7 @@ Partial Module Module1
         Dim WORD As String, X As Double, Y As Double
         Dim DEFX As Double, RSTX As Double, LCTX As Double
         Dim DEFY As Double, RST As Double, SDEFY As Double, LCT As Double, IEL As Double
-        Dim COUNT As Integer, ICOUNT_Renamed As Integer, IX As Integer, IY As Integer
+        Dim COUNT As Integer, ICOUNT As Integer, IX As Integer, IY As Integer
         Dim IDEFX As Integer, IRST As Integer, ILCT As Integer
         Dim FNT As New System.Drawing.Font("MSゴシック 太字", 12)
         Dim FNTS As New System.Drawing.Font("MSゴシック 太字", 8)
@@ -34,9 +34,9 @@ Partial Module Module1
         IDEFX = Int(DEFX)
         IRST = Int(RSTX)
         ILCT = Int(LCTX)
-        ICOUNT_Renamed = Len(D_SYMBOL)
+        ICOUNT = Len(D_SYMBOL)
         WORD = D_SYMBOL
-        For COUNT = 1 To ICOUNT_Renamed
+        For COUNT = 1 To ICOUNT
             WORD = Mid(D_SYMBOL, COUNT, 1)
             If WORD <> "^" And WORD <> "_" And WORD <> "@" Then
                 'グループ1
@@ -162,10 +162,10 @@ NXTCHR:
     Sub PLOTDATE(ByVal graph)
         Dim FNT As New System.Drawing.Font("MSゴシック", 12)
         Dim BRS As New System.Drawing.SolidBrush(System.Drawing.Color.Black)
-        Dim NOW_Renamed As Date = Date.Now
+        Dim NOWTIME As Date = Date.Now
         ' Parts have no leading zeros, so the text width can vary. The fixed pixel position does
         ' not scale with P_SCF.
-        Dim RDT As String = NOW_Renamed.Year.ToString & "/" & NOW_Renamed.Month.ToString & "/" & NOW_Renamed.Day.ToString
+        Dim RDT As String = NOWTIME.Year.ToString & "/" & NOWTIME.Month.ToString & "/" & NOWTIME.Day.ToString
         graph.DrawString(RDT, FNT, BRS, 38, 10)
         FNT.Dispose() : BRS.Dispose()
     End Sub
@@ -173,10 +173,10 @@ NXTCHR:
     Sub PLOTTIME(ByVal graph)
         Dim FNT As New System.Drawing.Font("MSゴシック", 12)
         Dim BRS As New System.Drawing.SolidBrush(System.Drawing.Color.Black)
-        Dim NOW_Renamed As Date = Date.Now
+        Dim NOWTIME As Date = Date.Now
         ' Parts have no leading zeros, so the text width can vary. The fixed pixel position does
         ' not scale with P_SCF.
-        Dim RTM As String = NOW_Renamed.Hour.ToString & ":" & NOW_Renamed.Minute.ToString & ":" & NOW_Renamed.Second.ToString
+        Dim RTM As String = NOWTIME.Hour.ToString & ":" & NOWTIME.Minute.ToString & ":" & NOWTIME.Second.ToString
         graph.DrawString(RTM, FNT, BRS, 127, 10)
         FNT.Dispose() : BRS.Dispose()
     End Sub
