@@ -228,21 +228,21 @@ J20:    D_SYMBOL = YANAME
             Else
                 ix1 = ix2
             End If
-            ' CInt rounds to nearest while Int floors, so nearby positions here can differ by one
-            ' pixel from those in AXISNY.
-            iy2 = CInt(P_YS + I * NVYPLOT * P_YD - 3.0 + 2.0)
+            ' Assigning to an Integer rounds to nearest while Int floors, so nearby positions here
+            ' can differ by one pixel from those in AXISNY.
+            iy2 = P_YS + I * NVYPLOT * P_YD - 3.0 + 2.0
             P_XSTR = ix1:
             P_YSTR = iy2:
             D_SYMBOL = P_CNM
             DSYMBOL(graph)
         Next
         If P_NCA = 0 Then GoTo J20
-        ix1 = CInt(P_A)
+        ix1 = P_A
         ' The exponent goes above the plot when YFPLOT > 1, and otherwise below it.
         If YFPLOT > 1.0 Then
-            iy2 = CInt(P_YS + P_YL + 12.0)
+            iy2 = P_YS + P_YL + 12.0
         Else
-            iy2 = CInt(P_YS - 40.0)
+            iy2 = P_YS - 40.0
         End If
         P_XSTR = ix1:
         P_YSTR = iy2
@@ -251,19 +251,19 @@ J20:    D_SYMBOL = YANAME
         P_CNM = Str(LM)
         P_LNM = Len(P_CNM)
         If LM > 0 Then P_CNM = Right(P_CNM, P_LNM - 1)
-        ix1 = CInt(ix1 + 25.0)
-        iy2 = CInt(iy2 + 5.0)
+        ix1 = ix1 + 25.0
+        iy2 = iy2 + 5.0
         P_XSTR = ix1:
         P_YSTR = iy2
         D_SYMBOL = P_CNM
         HDSYMBOL(graph)
 J20:    D_SYMBOL = YANAME
         ILX = Len(D_SYMBOL)
-        iy2 = CInt(P_YS + P_YL * 0.5 - ILX * 3.0)
+        iy2 = P_YS + P_YL * 0.5 - ILX * 3.0
         If X0APLOT < 0 Then
-            ix1 = CInt(ix2 - LTX * 3.0 - 50.0)
+            ix1 = ix2 - LTX * 3.0 - 50.0
         Else
-            ix1 = CInt(ix2 + LTX * 7.0 + 15.0) 'label x coordinates
+            ix1 = ix2 + LTX * 7.0 + 15.0 'label x coordinates
         End If
         P_XSTR = ix1:
         P_YSTR = iy2

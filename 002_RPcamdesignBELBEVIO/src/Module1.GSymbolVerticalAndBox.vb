@@ -53,11 +53,11 @@ Partial Module Module1
                         ' The transform shifts by half the measured width and rotates by -90
                         ' degrees. The undo steps below must run in reverse order, or every later
                         ' character would be drawn with this offset.
-                        graph.TranslateTransform((IX), (IY) + .Width / 2)
-                        graph.RotateTransform((-90))
+                        graph.TranslateTransform(IX, IY + .Width / 2)
+                        graph.RotateTransform(-90)
                         graph.DrawString(WORD, FNT, BRS, 0, 0)
-                        graph.RotateTransform((90))
-                        graph.TranslateTransform(-(IX), -(IY) - .Width / 2)
+                        graph.RotateTransform(90)
+                        graph.TranslateTransform(-IX, -IY - .Width / 2)
                         ' A character that StrConv leaves unchanged when widened counts as
                         ' full-width and takes the larger advance. RSH keeps this choice so a
                         ' following second "^" can step back by the same amount.
@@ -81,11 +81,11 @@ Partial Module Module1
                 If USH Then
                     IY = Int(Y)
                     With graph.MeasureString(WORD, FNTS)
-                        graph.TranslateTransform((IRST), (IY) + .Width / 2)
-                        graph.RotateTransform((-90))
+                        graph.TranslateTransform(IRST, IY + .Width / 2)
+                        graph.RotateTransform(-90)
                         graph.DrawString(WORD, FNTS, BRS, 0, 0)
-                        graph.RotateTransform((90))
-                        graph.TranslateTransform(-(IRST), -(IY) - .Width / 2)
+                        graph.RotateTransform(90)
+                        graph.TranslateTransform(-IRST, -IY - .Width / 2)
                         If StrConv(WORD, VbStrConv.Wide) = WORD Then
                             Y = Y - LCT
                             RSH = True
@@ -99,11 +99,11 @@ Partial Module Module1
                 If LSH Then
                     IY = Int(Y)
                     With graph.MeasureString(WORD, FNTS)
-                        graph.TranslateTransform((IDEFX), (IY) + .Width / 2)
-                        graph.RotateTransform((-90))
+                        graph.TranslateTransform(IDEFX, IY + .Width / 2)
+                        graph.RotateTransform(-90)
                         graph.DrawString(WORD, FNTS, BRS, 0, 0)
-                        graph.RotateTransform((90))
-                        graph.TranslateTransform(-(IDEFX), -(IY) - .Width / 2)
+                        graph.RotateTransform(90)
+                        graph.TranslateTransform(-IDEFX, -IY - .Width / 2)
                         If StrConv(WORD, VbStrConv.Wide) = WORD Then
                             Y = Y - LCT
                             RSH = True
@@ -124,11 +124,11 @@ Partial Module Module1
                     End If
                     IY = Int(Y)
                     With graph.MeasureString(WORD, FNT)
-                        graph.TranslateTransform((ILCT), (IY) + .Width / 2)
-                        graph.RotateTransform((-90))
+                        graph.TranslateTransform(ILCT, IY + .Width / 2)
+                        graph.RotateTransform(-90)
                         graph.DrawString(WORD, FNT, BRS, 0, 0)
-                        graph.RotateTransform((90))
-                        graph.TranslateTransform(-(ILCT), -(IY) - .Width / 2)
+                        graph.RotateTransform(90)
+                        graph.TranslateTransform(-ILCT, -IY - .Width / 2)
                         If StrConv(WORD, VbStrConv.Wide) = WORD Then
                             Y = Y - RST
                             RSH = True

@@ -14,8 +14,8 @@ Partial Module Module1
         '*  This program draws both horizontal and vertical grid lines on a *
         '*  plot. *
         '***********************************************************************
-        GRIDX((graph)) 'draw vertical grid lines
-        GRIDY((graph)) 'draw horizontal grid lines
+        GRIDX(graph) 'draw vertical grid lines
+        GRIDY(graph) 'draw horizontal grid lines
     End Sub
     Public Sub GRIDX(ByVal graph)
         '***********************************************************************
@@ -25,12 +25,12 @@ Partial Module Module1
         Dim YS, YD As Integer
         Dim N, XV As Integer
         ' Plot y grows upward but screen y grows downward, so each y is mirrored as P_H minus the
-        ' plot value. Int floors before CInt, so pixels round toward minus infinity.
-        YS = CInt(Int(P_H - P_YS))
-        YD = CInt(Int(P_H - P_YS - P_YL))
+        ' plot value. Int floors, so pixels round toward minus infinity.
+        YS = Int(P_H - P_YS)
+        YD = Int(P_H - P_YS - P_YL)
         ' This draws NXPLOT + 1 lines, including both edges. A negative NXPLOT draws none.
         For N = 0 To NXPLOT
-            XV = CInt(Int(P_XS + N * P_XD))
+            XV = Int(P_XS + N * P_XD)
             graph.DrawLine(gpBlackPen, XV, YS, XV, YD)
         Next
         gpBlackPen.Dispose()
@@ -42,10 +42,10 @@ Partial Module Module1
         Dim gpBlackPen As New Pen(Color.Black, 1) 'change black to drawing color
         Dim XS, XD As Integer
         Dim N, YV As Integer
-        XS = CInt(Int(P_XS))
-        XD = CInt(Int(P_XS + P_XL))
+        XS = Int(P_XS)
+        XD = Int(P_XS + P_XL)
         For N = 0 To NYPLOT
-            YV = CInt(Int(P_H - P_YS - N * P_YD))
+            YV = Int(P_H - P_YS - N * P_YD)
             graph.DrawLine(gpBlackPen, XS, YV, XD, YV)
         Next
         gpBlackPen.Dispose()
@@ -72,19 +72,19 @@ Partial Module Module1
         Else
             MIN = 1
         End If
-        Y1 = CInt(Int(P_H - P_YS))
-        Y2 = CInt(Int(P_H - P_YS - P_YL))
+        Y1 = Int(P_H - P_YS)
+        Y2 = Int(P_H - P_YS - P_YL)
         For N = 0 To NXPLOT - 1
             For M = 1 To MAX Step MIN
                 ' Each line is offset Log(M)/P_LD of a decade from decade N. M = 1 gives Log(1) =
                 ' 0, the decade start itself.
-                X1 = CInt(Int(P_XS + (N + Log(M) / P_LD) * P_XD))
+                X1 = Int(P_XS + (N + Log(M) / P_LD) * P_XD)
                 graph.DrawLine(gpBlackPen, X1, Y1, X1, Y2)
             Next M
         Next N
         ' The inner loop never reaches M = 10, so the last decade's end line at P_XS + P_XL is
         ' drawn here.
-        X1 = CInt(Int(P_XS + P_XL))
+        X1 = Int(P_XS + P_XL)
         graph.DrawLine(gpBlackPen, X1, Y1, X1, Y2)
         gpBlackPen.Dispose()
     End Sub
@@ -108,16 +108,16 @@ Partial Module Module1
         Else
             MIN = 1
         End If
-        X1 = CInt(Int(P_XS))
-        X2 = CInt(Int(P_XS + P_XL))
+        X1 = Int(P_XS)
+        X2 = Int(P_XS + P_XL)
         For N = 0 To NYPLOT - 1
             For M = 1 To MAX Step MIN
-                YV = CInt(Int(P_H - P_YS - (N + Log(M) / P_LD) * P_YD))
+                YV = Int(P_H - P_YS - (N + Log(M) / P_LD) * P_YD)
                 graph.DrawLine(gpBlackPen, X1, YV, X2, YV)
             Next M
         Next N
         ' This closes the top decade, which the loop stops short of.
-        YV = CInt(Int(P_H - P_YS - P_YL))
+        YV = Int(P_H - P_YS - P_YL)
         graph.DrawLine(gpBlackPen, X1, YV, X2, YV)
         gpBlackPen.Dispose()
     End Sub
@@ -141,10 +141,10 @@ Partial Module Module1
                 V1 = P_YS + M * P_YD
                 ' Screen point = origin + 3x3 matrix rows times (u, v, w). Row 2 is subtracted
                 ' from P_H - P_YORG because screen y grows downward.
-                XS = CInt(Int(P_XORG + P3D_M11 * U1 + P3D_M12 * V1 + P3D_M13 * W1))
-                YS = CInt(Int(P_H - P_YORG - P3D_M21 * U1 - P3D_M22 * V1 - P3D_M23 * W1))
-                XD = CInt(Int(P_XORG + P3D_M11 * U2 + P3D_M12 * V1 + P3D_M13 * W1))
-                YD = CInt(Int(P_H - P_YORG - P3D_M21 * U2 - P3D_M22 * V1 - P3D_M23 * W1))
+                XS = Int(P_XORG + P3D_M11 * U1 + P3D_M12 * V1 + P3D_M13 * W1)
+                YS = Int(P_H - P_YORG - P3D_M21 * U1 - P3D_M22 * V1 - P3D_M23 * W1)
+                XD = Int(P_XORG + P3D_M11 * U2 + P3D_M12 * V1 + P3D_M13 * W1)
+                YD = Int(P_H - P_YORG - P3D_M21 * U2 - P3D_M22 * V1 - P3D_M23 * W1)
                 graph.DrawLine(gpBlackPen, XS, YS, XD, YD)
             Next M
         Next L
@@ -155,10 +155,10 @@ Partial Module Module1
             W1 = P_ZS + L * P_ZD
             For N = 0 To NXPLOT
                 U1 = P_XS + N * P_XD
-                XS = CInt(Int(P_XORG + P3D_M11 * U1 + P3D_M12 * V1 + P3D_M13 * W1))
-                YS = CInt(Int(P_H - P_YORG - P3D_M21 * U1 - P3D_M22 * V1 - P3D_M23 * W1))
-                XD = CInt(Int(P_XORG + P3D_M11 * U1 + P3D_M12 * V2 + P3D_M13 * W1))
-                YD = CInt(Int(P_H - P_YORG - P3D_M21 * U1 - P3D_M22 * V2 - P3D_M23 * W1))
+                XS = Int(P_XORG + P3D_M11 * U1 + P3D_M12 * V1 + P3D_M13 * W1)
+                YS = Int(P_H - P_YORG - P3D_M21 * U1 - P3D_M22 * V1 - P3D_M23 * W1)
+                XD = Int(P_XORG + P3D_M11 * U1 + P3D_M12 * V2 + P3D_M13 * W1)
+                YD = Int(P_H - P_YORG - P3D_M21 * U1 - P3D_M22 * V2 - P3D_M23 * W1)
                 graph.DrawLine(gpBlackPen, XS, YS, XD, YD)
             Next N
         Next L
@@ -169,10 +169,10 @@ Partial Module Module1
             V1 = P_YS + M * P_YD
             For N = 0 To NXPLOT
                 U1 = P_XS + N * P_XD
-                XS = CInt(Int(P_XORG + P3D_M11 * U1 + P3D_M12 * V1 + P3D_M13 * W1))
-                YS = CInt(Int(P_H - P_YORG - P3D_M21 * U1 - P3D_M22 * V1 - P3D_M23 * W1))
-                XD = CInt(Int(P_XORG + P3D_M11 * U1 + P3D_M12 * V1 + P3D_M13 * W2))
-                YD = CInt(Int(P_H - P_YORG - P3D_M21 * U1 - P3D_M22 * V1 - P3D_M23 * W2))
+                XS = Int(P_XORG + P3D_M11 * U1 + P3D_M12 * V1 + P3D_M13 * W1)
+                YS = Int(P_H - P_YORG - P3D_M21 * U1 - P3D_M22 * V1 - P3D_M23 * W1)
+                XD = Int(P_XORG + P3D_M11 * U1 + P3D_M12 * V1 + P3D_M13 * W2)
+                YD = Int(P_H - P_YORG - P3D_M21 * U1 - P3D_M22 * V1 - P3D_M23 * W2)
                 graph.DrawLine(gpBlackPen, XS, YS, XD, YD)
             Next N
         Next M
@@ -195,27 +195,27 @@ Partial Module Module1
         Dim gpBlackPen As New Pen(Color.Black, 1) 'change black to drawing color
         Dim YS, XV, YD, XD As Integer
         Dim N, NT As Integer
-        YS = CInt(Int(P_H - P_YS))
+        YS = Int(P_H - P_YS)
         ' Ticks rise 0.15*P_SCF above the axis.
-        YD = CInt(Int(P_H - P_YS - 0.15 * P_SCF))
+        YD = Int(P_H - P_YS - 0.15 * P_SCF)
         'draw x-axes
         For N = 0 To NXPLOT 'draw ticks
-            XV = CInt(Int(P_XS + N * P_XD))
+            XV = Int(P_XS + N * P_XD)
             graph.DrawLine(gpBlackPen, XV, YS, XV, YD)
         Next
-        XV = CInt(Int(P_XS))
+        XV = Int(P_XS)
         ' The axis overshoots the plot by 0.45*P_SCF so the arrowhead clears the last tick. With
         ' P_SCF = 100 that is 45 pixels.
-        XD = CInt(Int(P_XS + P_XL + 0.45 * P_SCF))
+        XD = Int(P_XS + P_XL + 0.45 * P_SCF)
         graph.DrawLine(gpBlackPen, XV, YS, XD, YS)
         'draw arrowhead
         XV = XD
         ' Both barbs run from the tip back to P_XL + 0.1*P_SCF, 12% of P_SCF above and below. With
         ' P_SCF = 100 they are 35 pixels back and 12 pixels either side.
-        XD = CInt(Int(P_XS + P_XL + 0.1 * P_SCF))
-        YD = CInt(Int(P_H - P_YS - 0.12 * P_SCF))
+        XD = Int(P_XS + P_XL + 0.1 * P_SCF)
+        YD = Int(P_H - P_YS - 0.12 * P_SCF)
         graph.DrawLine(gpBlackPen, XV, YS, XD, YD)
-        YD = CInt(Int(P_H - P_YS + 0.12 * P_SCF))
+        YD = Int(P_H - P_YS + 0.12 * P_SCF)
         graph.DrawLine(gpBlackPen, XV, YS, XD, YD)
         gpBlackPen.Dispose()
     End Sub

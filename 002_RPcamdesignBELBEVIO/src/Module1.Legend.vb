@@ -18,12 +18,12 @@ Partial Module Module1
         WSYMBOL = SYMBOL : WXSYMBOL = PXSYMBOL : WYSYMBOL = PYSYMBOL
         WNUMPEN = NUMPEN
         Dim PLBX As Integer, PLBY As Integer
-        Dim PLBW As Integer = CInt(Int(PLEGENDWIDTH * P_SCF))
-        Dim PLBH As Integer = CInt(Int(PLEGENDHEIGHT * P_SCF))
-        PLBX = CInt(Int(PXLEGEND * P_SCF))
+        Dim PLBW As Integer = Int(PLEGENDWIDTH * P_SCF)
+        Dim PLBH As Integer = Int(PLEGENDHEIGHT * P_SCF)
+        PLBX = Int(PXLEGEND * P_SCF)
         ' Chart y grows upward but pixel y grows downward, so the top edge is P_H minus the box
         ' top. With P_H=600, PYLEGEND=1, PLEGENDHEIGHT=2 and P_SCF=50 this gives 450.
-        PLBY = CInt(Int(P_H - ((PYLEGEND + PLEGENDHEIGHT) * P_SCF)))
+        PLBY = Int(P_H - ((PYLEGEND + PLEGENDHEIGHT) * P_SCF))
         graph.FillRectangle(Brushes.White, PLBX, PLBY, PLBW, PLBH)
         graph.DrawRectangle(PEN1, PLBX, PLBY, PLBW, PLBH)
         ' Labels start at +1.2, just right of the sample column, which runs from +0.15 to +1.15.
@@ -31,9 +31,9 @@ Partial Module Module1
 
         ' LEGEND PLOT
 
-        Dim PXLIN1 As Integer = CInt(Int((PXLEGEND + 0.15) * P_SCF))
-        Dim PXLIN2 As Integer = CInt(Int((PXLEGEND + 1.15) * P_SCF))
-        Dim PXLINC As Integer = CInt(Int((PXLEGEND + 0.65) * P_SCF))
+        Dim PXLIN1 As Integer = Int((PXLEGEND + 0.15) * P_SCF)
+        Dim PXLIN2 As Integer = Int((PXLEGEND + 1.15) * P_SCF)
+        Dim PXLINC As Integer = Int((PXLEGEND + 0.65) * P_SCF)
         Dim PYLIN As Integer
         Dim I As Integer
         For I = 1 To NUMLEGEND
@@ -44,7 +44,7 @@ Partial Module Module1
             PYSYMBOL = PYLEGEND + (I - 1) * 0.55 + 0.35
             PSYMBOL(graph)
             ' Uses the same height as PYSYMBOL, so the sample sits level with its label.
-            PYLIN = CInt(Int(P_H - ((PYLEGEND + (I - 1) * 0.55 + 0.35) * P_SCF)))
+            PYLIN = Int(P_H - ((PYLEGEND + (I - 1) * 0.55 + 0.35) * P_SCF))
             NUMPEN = CInt(NUMPLEGEND(I))
             PENTHICK = CInt(NUMTLEGEND(I))
             ' Called after NUMPEN and PENTHICK are set for this entry and before anything is drawn

@@ -206,9 +206,9 @@ Partial Module Module1
             PY0 = Int(P_H - YP)
             ' The order matters here: a white disk first, then the outline, then a 4-pixel dot in
             ' the centre. A different order would hide the dot or the outline.
-            graph.FillEllipse(Brushes.White, CType(PX0 - 5, Integer), CType(PY0 - 5, Integer), 10, 10)
+            graph.FillEllipse(Brushes.White, PX0 - 5, PY0 - 5, 10, 10)
             graph.DrawEllipse(P_PKIND, PX0 - 5, PY0 - 5, 10, 10)
-            graph.FillEllipse(P_BCOLOR, CType(PX0 - 2, Integer), CType(PY0 - 2, Integer), 4, 4)
+            graph.FillEllipse(P_BCOLOR, PX0 - 2, PY0 - 2, 4, 4)
         Next KD
     End Sub
     '
