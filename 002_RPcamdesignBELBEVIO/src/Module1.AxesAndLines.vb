@@ -35,7 +35,6 @@ Partial Module Module1
     Public Sub AXISNX(ByVal graph)
         Dim LX As Double, LN As Double, LM As Integer
         Dim A, B As Double
-        Dim DUM As String, ch As String
         A = Abs(XMINPLOT)
         B = Abs(XMAXPLOT)
         LX = B
@@ -56,7 +55,7 @@ Partial Module Module1
         End If
         Dim P_A As Double
         Dim DV As Double
-        Dim Y As Double, YX As Double, XX As Double
+        Dim YX As Double, XX As Double
         Dim ILX As Integer, I As Integer
         P_A = P_YS - 15
         ' This is the data step between labels, which fall on every NVXPLOT-th tick. For example,
@@ -107,8 +106,7 @@ J20:    D_SYMBOL = XANAME
     Public Sub AXISNY(ByVal graph)
         Dim LX As Double, LN As Double, LM As Integer, I As Integer
         Dim A, B As Double, DV As Double
-        Dim DUM As String, ch As String
-        Dim P_A As Double, XA As Double, YX As Double, XX As Double
+        Dim P_A As Double, YX As Double, XX As Double
         Dim ILX As Integer, LTX As Integer
         A = Abs(YMINPLOT)
         B = Abs(YMAXPLOT)
@@ -171,8 +169,7 @@ J20:    D_SYMBOL = YANAME
         Dim PX As New Pen(Color.Black, 1.0F)
         Dim I As Integer, ILX As Integer, LTX As Integer, LM As Integer, ix1 As Integer, ix2 As Integer, iy1 As Integer, iy2 As Integer
         Dim A, B, DV, AA, BB, LN As Double
-        Dim DUM As String, ch As String
-        Dim P_A As Double, XA As Double, YX As Double, XX As Double, YFL As Double
+        Dim P_A As Double, YX As Double
         ' The Y axis is drawn at data X = X0APLOT, not at the left edge.
         P_A = X0APLOT * P_SCF + P_X0
         ix1 = Int(P_A)
@@ -272,8 +269,8 @@ J20:    D_SYMBOL = YANAME
     End Sub
 
     Public Sub LAXISNX(ByVal graph)
-        Dim I As Integer, YY As Integer, ILX As Integer, ch As Integer
-        Dim P_A As Double, XX As Double, YX As Double
+        Dim I As Integer, YY As Integer, ILX As Integer
+        Dim P_A As Double, XX As Double
         P_A = P_YS - 15
         For I = 0 To P_NXVL
             P_NUMBER = XMINPLOT + I
@@ -308,8 +305,8 @@ J20:    D_SYMBOL = YANAME
     End Sub
 
     Public Sub LAXISNY(ByVal graph)
-        Dim I As Integer, ch As Integer, YY As Integer, ILX As Integer
-        Dim P_A As Double, XX As Double, YX As Double
+        Dim I As Integer, YY As Integer, ILX As Integer
+        Dim P_A As Double, XX As Double
         XX = P_XS - 15
         For I = 0 To P_NYVL
             P_NUMBER = YMINPLOT + I
@@ -362,7 +359,7 @@ J20:    D_SYMBOL = YANAME
         ' broken line
         P_PSELECTION()
         Dim I As Integer, iX1 As Integer, iY1 As Integer, iX2 As Integer, iY2 As Integer
-        Dim XP1, YP1, XP2, YP2, L1, L2, LL, LB1, LB2 As Double, iB1 As Integer, iB2 As Integer
+        Dim XP1, YP1, XP2, YP2, L2, LL, LB1, LB2 As Double, iB1 As Integer
         'Initial variables LB1: broken length, LB2: Blank length
         LB1 = 12.0 : LB2 = 5.0 : LL = 0.0 : L2 = 0.0 : iB1 = 1
         XP2 = (XPLOT(1) - XMINPLOT) * P_XRA * P_SCF + P_XS

@@ -194,7 +194,7 @@ Partial Module Module1
         '***********************************************************************
         Dim gpBlackPen As New Pen(Color.Black, 1) 'change black to drawing color
         Dim YS, XV, YD, XD As Integer
-        Dim N, NT As Integer
+        Dim N As Integer
         YS = Int(P_H - P_YS)
         ' Ticks rise 0.15*P_SCF above the axis.
         YD = Int(P_H - P_YS - 0.15 * P_SCF)

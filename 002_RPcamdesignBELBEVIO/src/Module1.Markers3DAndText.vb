@@ -7,8 +7,8 @@ Partial Module Module1
         ' Draws a hollow diamond at each point. Every plot routine maps a point the same way:
         ' offset from the minimum, scale, shift, project, then flip to screen y.
         Dim PX, XP, PY, YP As Double, KD As Integer
-        Dim PX0, PX2D, PY0, PY2D As Integer
-        Dim PZ, ZP As Double, PZ2D As Double
+        Dim PX0, PY0 As Integer
+        Dim PZ As Double
         '
         Call P_PSELECTION()
         '
@@ -39,8 +39,8 @@ Partial Module Module1
     '
     Public Sub BPLOT3D(ByVal graph As Object)
         Dim PX, XP, PY, YP As Double, KD As Integer
-        Dim PX0, PX2D, PY0, PY2D As Integer
-        Dim PZ, ZP As Double, PZ2D As Double
+        Dim PX0, PY0 As Integer
+        Dim PZ As Double
         '
         Call P_PSELECTION()
         '
@@ -60,8 +60,8 @@ Partial Module Module1
     '
     Public Sub PPLOT3D(ByVal graph As Object)
         Dim PX, XP, PY, YP As Double, KD As Integer
-        Dim PX0, PX2D, PY0, PY2D As Integer
-        Dim PZ, ZP As Double, PZ2D As Double
+        Dim PX0, PY0 As Integer
+        Dim PZ As Double
         '
         Call P_PSELECTION()
         '
@@ -80,8 +80,8 @@ Partial Module Module1
     '
     Public Sub PCPLOT3D(ByVal graph As Object)
         Dim PX, XP, PY, YP As Double, KD As Integer
-        Dim PX0, PX2D, PY0, PY2D As Integer
-        Dim PZ, ZP As Double, PZ2D As Double
+        Dim PX0, PY0 As Integer
+        Dim PZ As Double
         '
         Call P_BSELECTION()
         '
@@ -100,8 +100,8 @@ Partial Module Module1
     '
     Public Sub PTPLOT3D(ByVal graph As Object)
         Dim PX, XP, PY, YP As Double, KD As Integer
-        Dim PX0, PX2D, PY0, PY2D As Integer
-        Dim PZ, ZP As Double, PZ2D As Double
+        Dim PX0, PY0 As Integer
+        Dim PZ As Double
         '
         Call P_BSELECTION()
         '
@@ -124,8 +124,8 @@ Partial Module Module1
     '
     Public Sub PRPLOT3D(ByVal graph As Object)
         Dim PX, XP, PY, YP As Double, KD As Integer
-        Dim PX0, PX2D, PY0, PY2D As Integer
-        Dim PZ, ZP As Double, PZ2D As Double
+        Dim PX0, PY0 As Integer
+        Dim PZ As Double
         '
         Call P_BSELECTION()
         '
@@ -143,8 +143,8 @@ Partial Module Module1
     '
     Public Sub PNPLOT3D(ByVal graph As Object)
         Dim PX, XP, PY, YP As Double, KD As Integer
-        Dim PX0, PX2D, PY0, PY2D As Integer
-        Dim PZ, ZP As Double, PZ2D As Double
+        Dim PX0, PY0 As Integer
+        Dim PZ As Double
         '
         Call P_BSELECTION()
         '
@@ -167,8 +167,8 @@ Partial Module Module1
     '
     Public Sub PDPLOT3D(ByVal graph As Object)
         Dim PX, XP, PY, YP As Double, KD As Integer
-        Dim PX0, PX2D, PY0, PY2D As Integer
-        Dim PZ, ZP As Double, PZ2D As Double
+        Dim PX0, PY0 As Integer
+        Dim PZ As Double
         '
         Call P_BSELECTION()
         '
@@ -190,8 +190,8 @@ Partial Module Module1
     '
     Public Sub DCPLOT3D(ByVal graph As Object)
         Dim PX, XP, PY, YP As Double, KD As Integer
-        Dim PX0, PX2D, PY0, PY2D As Integer
-        Dim PZ, ZP As Double, PZ2D As Double
+        Dim PX0, PY0 As Integer
+        Dim PZ As Double
         '
         Call P_PSELECTION()
         Call P_BSELECTION()
@@ -214,8 +214,8 @@ Partial Module Module1
     '
     Public Sub POLYGONPLOT3D(ByVal graph As Object)
         Dim PX, XP, PY, YP As Double, KD As Integer
-        Dim PX0, PX2D, PY0, PY2D As Integer
-        Dim PZ, ZP As Double, PZ2D As Double
+        Dim PX0, PY0 As Integer
+        Dim PZ As Double
         ' The upper bound NDPOLYGON-1 gives NDPOLYGON points. The loop writes PA(KD-1) to map its
         ' 1-based index onto this 0-based array.
         Dim PA(NDPOLYGON - 1) As Point
