@@ -30,7 +30,7 @@ Partial Module Module1
     ''' ln 10, so dividing Math.Log by this gives log10.
     ''' </summary>
     Public P_LD As Double = Math.Log(10)
-    Public PAI As Double = 3.141592653589793
+    Public PAI As Double = Math.PI
     Public PAI2 As Double = PAI * 2.0
     Public DR As Double = PAI / 180.0
     Public RD As Double = 180.0 / PAI
