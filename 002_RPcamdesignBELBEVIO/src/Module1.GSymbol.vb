@@ -8,8 +8,8 @@ Imports VB = Microsoft.VisualBasic
 Partial Module Module1
 
     Public Sub GSYMBOL(ByVal graph)
-        Dim Flag, Flag1, Flag2 As Boolean
-        Dim Flag3, Flag4 As Boolean
+        Dim SUPERSCRIPT, SUBSCRIPT, ACCENT As Boolean
+        Dim LASTWIDE, CARETSEEN As Boolean
         Dim P1 As String
         Dim Y, YY, X1, YHAN, YYY, LINETOP As Double
         Dim SNG2, YHAN2, YHAN3 As Double
@@ -52,7 +52,7 @@ Partial Module Module1
         For I = 1 To L1
             P1 = Mid(D_SYMBOL, I, 1)
             If P1 <> "^" And P1 <> "_" And P1 <> "@" Then
-                If Flag = False And Flag1 = False And Flag2 = False Then
+                If SUPERSCRIPT = False And SUBSCRIPT = False And ACCENT = False Then
                     ' Narrow letters are drawn shifted right by YHAN, and the matching subtraction
                     ' after the advance keeps their net advance at SNG.
                     If P1 = "i" Then X1 = X1 + YHAN
@@ -69,7 +69,7 @@ Partial Module Module1
                     ' advances by SNG2 rather than SNG.
                     If StrConv(P1, vbWide) = P1 Then
                         X1 = X1 + SNG2
-                        Flag3 = True
+                        LASTWIDE = True
                     Else
                         X1 = X1 + SNG
                         If P1 = "m" Then X1 = X1 + YHAN
@@ -81,36 +81,36 @@ Partial Module Module1
                         If P1 = "t" Then X1 = X1 - YHAN
                         If P1 = "r" Then X1 = X1 - YHAN
                         If P1 = "I" Then X1 = X1 - YHAN
-                        Flag3 = False
+                        LASTWIDE = False
                     End If
                 End If
-                If Flag = True Then
+                If SUPERSCRIPT = True Then
                     LINE = Int(X1)
                     graph.DrawString(P1, font2, brush, LINE, F3)
                     If StrConv(P1, vbWide) = P1 Then
                         X1 = X1 + YHAN3
-                        Flag3 = True
+                        LASTWIDE = True
                     Else
                         X1 = X1 + YHAN2
-                        Flag3 = False
+                        LASTWIDE = False
                     End If
                 End If
-                If Flag1 = True Then
+                If SUBSCRIPT = True Then
                     LINE = Int(X1)
                     graph.DrawString(P1, font2, brush, LINE, F2)
                     If StrConv(P1, vbWide) = P1 Then
                         X1 = X1 + YHAN3
-                        Flag3 = True
+                        LASTWIDE = True
                     Else
                         X1 = X1 + YHAN2
-                        Flag3 = False
+                        LASTWIDE = False
                     End If
 
                 End If
-                If Flag2 = True Then
+                If ACCENT = True Then
                     ' Overline-height mode first steps back by the previous character's advance,
-                    ' wide or normal per Flag3, so the character is drawn above that one.
-                    If Flag3 = True Then
+                    ' wide or normal per LASTWIDE, so the character is drawn above that one.
+                    If LASTWIDE = True Then
                         X1 = X1 - SNG2
                     Else
                         X1 = X1 - SNG
@@ -119,41 +119,41 @@ Partial Module Module1
                     graph.DrawString(P1, font1, brush, LINE, F4)
                     If StrConv(P1, vbWide) = P1 Then
                         X1 = X1 + SNG2
-                        Flag3 = True
+                        LASTWIDE = True
                     Else
                         X1 = X1 + SNG
-                        Flag3 = False
+                        LASTWIDE = False
                     End If
 
                 End If
             End If
             ' The first "^" starts superscript; a second "^" before any "@" switches to
-            ' overline-height mode instead. Only "@" clears Flag4, so "_" between two "^" markers
-            ' does not reset this.
+            ' overline-height mode instead. Only "@" clears CARETSEEN, so "_" between two "^"
+            ' markers does not reset this.
             If P1 = "^" Then
-                If Flag4 = True Then
-                    Flag2 = True
-                    Flag = False
-                    Flag1 = False
+                If CARETSEEN = True Then
+                    ACCENT = True
+                    SUPERSCRIPT = False
+                    SUBSCRIPT = False
                 Else
-                    Flag4 = True
-                    Flag2 = False
-                    Flag = True
-                    Flag1 = False
+                    CARETSEEN = True
+                    ACCENT = False
+                    SUPERSCRIPT = True
+                    SUBSCRIPT = False
                 End If
             End If
 
             If P1 = "_" Then
-                Flag2 = False
-                Flag = False
-                Flag1 = True
+                ACCENT = False
+                SUPERSCRIPT = False
+                SUBSCRIPT = True
 
             End If
             If P1 = "@" Then
-                Flag2 = False
-                Flag = False
-                Flag1 = False
-                Flag4 = False
+                ACCENT = False
+                SUPERSCRIPT = False
+                SUBSCRIPT = False
+                CARETSEEN = False
             End If
         Next
         font1.Dispose() : font2.Dispose() : brush.Dispose()

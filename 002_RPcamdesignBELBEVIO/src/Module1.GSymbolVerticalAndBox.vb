@@ -4,7 +4,7 @@ Partial Module Module1
     'BOXSTRING
 
     Public Sub GSYMBOLV(ByVal graph)
-        Dim USH As Boolean, FSH As Boolean, LSH As Boolean, RSH As Boolean, SUP As Boolean
+        Dim SUPERSCRIPT As Boolean, ACCENT As Boolean, SUBSCRIPT As Boolean, LASTWIDE As Boolean, CARETSEEN As Boolean
         Dim WORD As String, X As Double, Y As Double
         Dim DEFX As Double, RSTX As Double, LCTX As Double
         Dim DEFY As Double, RST As Double, SDEFY As Double, LCT As Double, IEL As Double
@@ -40,7 +40,7 @@ Partial Module Module1
             WORD = Mid(D_SYMBOL, COUNT, 1)
             If WORD <> "^" And WORD <> "_" And WORD <> "@" Then
                 'グループ1
-                If Not USH And Not LSH And Not FSH Then
+                If Not SUPERSCRIPT And Not SUBSCRIPT And Not ACCENT Then
                     If WORD = "i" Then Y = Y - IEL
                     If WORD = "j" Then Y = Y - IEL
                     If WORD = "f" Then Y = Y - IEL
@@ -59,11 +59,11 @@ Partial Module Module1
                         graph.RotateTransform(90)
                         graph.TranslateTransform(-IX, -IY - .Width / 2)
                         ' A character that StrConv leaves unchanged when widened counts as
-                        ' full-width and takes the larger advance. RSH keeps this choice so a
+                        ' full-width and takes the larger advance. LASTWIDE keeps this choice so a
                         ' following second "^" can step back by the same amount.
                         If StrConv(WORD, VbStrConv.Wide) = WORD Then
                             Y = Y - RST
-                            RSH = True
+                            LASTWIDE = True
                         Else
                             Y = Y - DEFY
                             If WORD = "i" Then Y = Y - IEL
@@ -73,12 +73,12 @@ Partial Module Module1
                             If WORD = "t" Then Y = Y - IEL
                             If WORD = "r" Then Y = Y - IEL
                             If WORD = "I" Then Y = Y - IEL
-                            RSH = False
+                            LASTWIDE = False
                         End If
                     End With
                 End If
                 'グループ2
-                If USH Then
+                If SUPERSCRIPT Then
                     IY = Int(Y)
                     With graph.MeasureString(WORD, FNTS)
                         graph.TranslateTransform(IRST, IY + .Width / 2)
@@ -88,15 +88,15 @@ Partial Module Module1
                         graph.TranslateTransform(-IRST, -IY - .Width / 2)
                         If StrConv(WORD, VbStrConv.Wide) = WORD Then
                             Y = Y - LCT
-                            RSH = True
+                            LASTWIDE = True
                         Else
                             Y = Y - SDEFY
-                            RSH = False
+                            LASTWIDE = False
                         End If
                     End With
                 End If
                 'グループ3
-                If LSH Then
+                If SUBSCRIPT Then
                     IY = Int(Y)
                     With graph.MeasureString(WORD, FNTS)
                         graph.TranslateTransform(IDEFX, IY + .Width / 2)
@@ -106,18 +106,18 @@ Partial Module Module1
                         graph.TranslateTransform(-IDEFX, -IY - .Width / 2)
                         If StrConv(WORD, VbStrConv.Wide) = WORD Then
                             Y = Y - LCT
-                            RSH = True
+                            LASTWIDE = True
                         Else
                             Y = Y - SDEFY
-                            RSH = False
+                            LASTWIDE = False
                         End If
                     End With
                 End If
                 'グループ4
-                If FSH Then
+                If ACCENT Then
                     ' The second "^" steps Y back by the last advance. This places the large
                     ' character beside the previous one at LCTX instead of above it.
-                    If RSH Then
+                    If LASTWIDE Then
                         Y = Y + RST
                     Else
                         Y = Y + DEFY
@@ -131,27 +131,27 @@ Partial Module Module1
                         graph.TranslateTransform(-ILCT, -IY - .Width / 2)
                         If StrConv(WORD, VbStrConv.Wide) = WORD Then
                             Y = Y - RST
-                            RSH = True
+                            LASTWIDE = True
                         Else
                             Y = Y - DEFY
-                            RSH = False
+                            LASTWIDE = False
                         End If
                     End With
                 End If
             End If
             If WORD = "^" Then
-                ' A "^" while SUP is set switches to the large left column. Otherwise "^" starts
-                ' raised small text and sets SUP.
-                If SUP Then FSH = True : USH = False : LSH = False : GoTo NXTCHR
-                SUP = True : FSH = False : USH = True : LSH = False
+                ' A "^" while CARETSEEN is set switches to the large left column. Otherwise "^"
+                ' starts raised small text and sets CARETSEEN.
+                If CARETSEEN Then ACCENT = True : SUPERSCRIPT = False : SUBSCRIPT = False : GoTo NXTCHR
+                CARETSEEN = True : ACCENT = False : SUPERSCRIPT = True : SUBSCRIPT = False
             End If
             If WORD = "_" Then
-                FSH = False : USH = False : LSH = True : GoTo NXTCHR
+                ACCENT = False : SUPERSCRIPT = False : SUBSCRIPT = True : GoTo NXTCHR
             End If
             If WORD = "@" Then
                 ' Leaving raised mode adds a fixed 5-unit gap before normal text resumes.
-                If USH Then Y = Y - 5
-                FSH = False : USH = False : LSH = False : SUP = False
+                If SUPERSCRIPT Then Y = Y - 5
+                ACCENT = False : SUPERSCRIPT = False : SUBSCRIPT = False : CARETSEEN = False
                 GoTo NXTCHR
             End If
 NXTCHR:

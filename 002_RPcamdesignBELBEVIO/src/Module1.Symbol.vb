@@ -98,11 +98,11 @@ Partial Module Module1
         Dim SYM As String
         Dim I As Integer
         Dim SL As Integer
-        Dim DISPF1 As Boolean
-        Dim DISPF2 As Boolean
-        Dim DISPF3 As Boolean
-        Dim DISPF4 As Boolean
-        Dim DISPF5 As Boolean
+        Dim SUPERSCRIPT As Boolean
+        Dim SUBSCRIPT As Boolean
+        Dim ACCENT As Boolean
+        Dim CARETSEEN As Boolean
+        Dim LASTWIDE As Boolean
         Dim DX1 As Double
         Dim DX0 As Double
         Dim DX2 As Double
@@ -111,11 +111,11 @@ Partial Module Module1
         Dim HAF1 As New Font("MSゴシック", 12)
         Dim HAF2 As New Font("MSゴシック", 8)
         Dim BRUSH As New SolidBrush(Color.Black)
-        DISPF1 = False
-        DISPF2 = False
-        DISPF3 = False
-        DISPF4 = False
-        DISPF5 = False
+        SUPERSCRIPT = False
+        SUBSCRIPT = False
+        ACCENT = False
+        CARETSEEN = False
+        LASTWIDE = False
         ' With P_SCF = 100, cells are 30 wide for normal characters and 52 for full-width ones,
         ' and narrow letters shift by 6.
         DX0 = 0.3 * P_SCF
@@ -143,7 +143,7 @@ Partial Module Module1
         For I = 1 To SL Step 1
             SYM = Mid(SYMBOL, I, 1)
             If SYM = "^" Or SYM = "_" Or SYM = "@" Then GoTo 500
-            If DISPF1 = True Or DISPF2 = True Or DISPF3 = True Then GoTo 340
+            If SUPERSCRIPT = True Or SUBSCRIPT = True Or ACCENT = True Then GoTo 340
             ' Narrow letters are shifted DX1 right before drawing, and that shift is taken back
             ' after the advance, so their advance stays DX0.
             If SYM = "i" Then
@@ -171,7 +171,7 @@ Partial Module Module1
             graph.DrawString(SYM, HAF1, BRUSH, GOSYM, GYSYM1)
             If StrConv(SYM, vbWide) = SYM Then
                 XS = XS + DX2
-                DISPF5 = True
+                LASTWIDE = True
             Else
                 XS = XS + DX0
                 If SYM = "m" Then
@@ -201,34 +201,34 @@ Partial Module Module1
                 If SYM = "I" Then
                     XS = XS - DX1
                 End If
-                DISPF5 = False
+                LASTWIDE = False
             End If
-340:        If DISPF1 = True Then
+340:        If SUPERSCRIPT = True Then
                 GOSYM = Int(XS)
                 graph.DrawString(SYM, HAF2, BRUSH, GOSYM, GYSYM3)
                 If StrConv(SYM, vbWide) = SYM Then
                     XS = XS + DXH2
-                    DISPF5 = True
+                    LASTWIDE = True
                 Else
                     XS = XS + DXH1
-                    DISPF5 = False
+                    LASTWIDE = False
                 End If
             End If
-            If DISPF2 = True Then
+            If SUBSCRIPT = True Then
                 GOSYM = Int(XS)
                 graph.DrawString(SYM, HAF2, BRUSH, GOSYM, GYSYM2)
                 If StrConv(SYM, vbWide) = SYM Then
                     XS = XS + DXH2
-                    DISPF5 = True
+                    LASTWIDE = True
                 Else
                     XS = XS + DXH1
-                    DISPF5 = False
+                    LASTWIDE = False
                 End If
             End If
-            If DISPF3 = True Then
-                ' DISPF5 records whether the last drawn character was full-width, so the back-up
+            If ACCENT = True Then
+                ' LASTWIDE records whether the last drawn character was full-width, so the back-up
                 ' step matches its cell.
-                If DISPF5 = True Then
+                If LASTWIDE = True Then
                     XS = XS - DX2
                 Else
                     XS = XS - DX0
@@ -237,34 +237,34 @@ Partial Module Module1
                 graph.DrawString(SYM, HAF1, BRUSH, GOSYM, GYSYM4)
                 If StrConv(SYM, vbWide) = SYM Then
                     XS = XS + DX2
-                    DISPF5 = True
+                    LASTWIDE = True
                 Else
                     XS = XS + DX0
-                    DISPF5 = False
+                    LASTWIDE = False
                 End If
             End If
 500:        If SYM = "^" Then
-                If DISPF4 = True Then
-                    DISPF3 = True
-                    DISPF1 = False
-                    DISPF2 = False
+                If CARETSEEN = True Then
+                    ACCENT = True
+                    SUPERSCRIPT = False
+                    SUBSCRIPT = False
                 Else
-                    DISPF4 = True
-                    DISPF3 = False
-                    DISPF1 = True
-                    DISPF2 = False
+                    CARETSEEN = True
+                    ACCENT = False
+                    SUPERSCRIPT = True
+                    SUBSCRIPT = False
                 End If
             End If
             If SYM = "_" Then
-                DISPF3 = False
-                DISPF1 = False
-                DISPF2 = True
+                ACCENT = False
+                SUPERSCRIPT = False
+                SUBSCRIPT = True
             End If
             If SYM = "@" Then
-                DISPF3 = False
-                DISPF1 = False
-                DISPF2 = False
-                DISPF4 = False
+                ACCENT = False
+                SUPERSCRIPT = False
+                SUBSCRIPT = False
+                CARETSEEN = False
             End If
         Next I
 

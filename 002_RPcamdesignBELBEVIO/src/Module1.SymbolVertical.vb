@@ -11,11 +11,11 @@ Partial Module Module1
     ''' </summary>
     Public Sub PSYMBOLV(ByVal graph As Object)
 
-        Dim Sym As Boolean = False
-        Dim Sym2 As Boolean = False
-        Dim Fra As Boolean = False
-        Dim Zen As Boolean = False
-        Dim Ine As Boolean = False
+        Dim SUPERSCRIPT As Boolean = False
+        Dim SUBSCRIPT As Boolean = False
+        Dim ACCENT As Boolean = False
+        Dim CARETSEEN As Boolean = False
+        Dim LASTWIDE As Boolean = False
 
         Dim symbol1 As String
 
@@ -82,7 +82,7 @@ Partial Module Module1
             ' Marker characters are never drawn and never move ypoint.
             If symbol1 <> "^" And symbol1 <> "_" And symbol1 <> "@" Then
 
-                If Sym = False And Sym2 = False And Fra = False Then
+                If SUPERSCRIPT = False And SUBSCRIPT = False And ACCENT = False Then
 
                     ' Narrow letters are drawn S_base2 further along, and the step below adds it
                     ' back, so their advance stays S_base1.
@@ -133,10 +133,10 @@ Partial Module Module1
                     graph.TranslateTransform(-ianchor_delta, -ianchor - Pextent.Width / 2)
 
                     ' A character unchanged by conversion to wide form counts as full-width and
-                    ' takes the larger step. Ine keeps this for the Fra step-back.
+                    ' takes the larger step. LASTWIDE keeps this for the ACCENT step-back.
                     If StrConv(symbol1, VbStrConv.Wide) = symbol1 Then
                         ypoint = ypoint - S_base3
-                        Ine = True
+                        LASTWIDE = True
                     Else
                         ypoint = ypoint - S_base1
 
@@ -176,13 +176,13 @@ Partial Module Module1
                             ypoint = ypoint + S_base2
                         End If
 
-                        Ine = False
+                        LASTWIDE = False
                     End If
 
                 End If
 
 
-                If Sym = True Then
+                If SUPERSCRIPT = True Then
 
 
                     ianchor = Int(ypoint)
@@ -201,15 +201,15 @@ Partial Module Module1
 
                     If StrConv(symbol1, VbStrConv.Wide) = symbol1 Then
                         ypoint = ypoint - S_base5
-                        Ine = True
+                        LASTWIDE = True
                     Else
                         ypoint = ypoint - S_base4
-                        Ine = False
+                        LASTWIDE = False
                     End If
 
                 End If
 
-                If Sym2 = True Then
+                If SUBSCRIPT = True Then
 
                     ianchor = Int(ypoint)
 
@@ -227,20 +227,20 @@ Partial Module Module1
 
                     If StrConv(symbol1, VbStrConv.Wide) = symbol1 Then
                         ypoint = ypoint - S_base5
-                        Ine = True
+                        LASTWIDE = True
                     Else
                         ypoint = ypoint - S_base4
-                        Ine = False
+                        LASTWIDE = False
                     End If
 
                 End If
 
                 ' Each character here first steps back by the previous character's advance, chosen
-                ' by Ine, then forward by its own, so ypoint moves only by the difference. Equal
+                ' by LASTWIDE, then forward by its own, so ypoint moves only by the difference. Equal
                 ' widths share one position, drawn 10 left of the base column.
-                If Fra = True Then
+                If ACCENT = True Then
 
-                    If Ine = True Then
+                    If LASTWIDE = True Then
                         ypoint = ypoint + S_base3
                     Else
                         ypoint = ypoint + S_base1
@@ -258,10 +258,10 @@ Partial Module Module1
 
                     If StrConv(symbol1, VbStrConv.Wide) = symbol1 Then
                         ypoint = ypoint - S_base3
-                        Ine = True
+                        LASTWIDE = True
                     Else
                         ypoint = ypoint - S_base1
-                        Ine = False
+                        LASTWIDE = False
                     End If
                 End If
 
@@ -270,47 +270,47 @@ Partial Module Module1
 
 
             ' The first "^" after the start or an "@" switches to small text at x-4. A second "^"
-            ' while Zen is still set switches to full-size Fra text. At most one of Sym, Sym2 and
-            ' Fra is ever true.
+            ' while CARETSEEN is still set switches to full-size ACCENT text. At most one of
+            ' SUPERSCRIPT, SUBSCRIPT and ACCENT is ever true.
             If symbol1 = "^" Then
 
-                If Zen = True Then
+                If CARETSEEN = True Then
 
-                    Fra = True
-                    Sym = False
-                    Sym2 = False
+                    ACCENT = True
+                    SUPERSCRIPT = False
+                    SUBSCRIPT = False
 
                 Else
 
-                    Zen = True
-                    Fra = False
-                    Sym = True
-                    Sym2 = False
+                    CARETSEEN = True
+                    ACCENT = False
+                    SUPERSCRIPT = True
+                    SUBSCRIPT = False
 
                 End If
 
             End If
 
-            ' "_" leaves Zen as it was, so a later "^" may go straight to Fra.
+            ' "_" leaves CARETSEEN as it was, so a later "^" may go straight to ACCENT.
             If symbol1 = "_" Then
 
-                Fra = False
-                Sym = False
-                Sym2 = True
+                ACCENT = False
+                SUPERSCRIPT = False
+                SUBSCRIPT = True
 
             End If
 
             If symbol1 = "@" Then
 
-                If Sym = True Then
+                If SUPERSCRIPT = True Then
                     ' This gap is a fixed 5, not scaled by P_SCF.
                     ypoint = ypoint - 5
                 End If
 
-                Fra = False
-                Sym = False
-                Sym2 = False
-                Zen = False
+                ACCENT = False
+                SUPERSCRIPT = False
+                SUBSCRIPT = False
+                CARETSEEN = False
 
             End If
 
